@@ -243,7 +243,9 @@ Public Class Frm_Setup
 
             Case Keys.F12
                 ' F12 opens the selected format in selection mode and registers the definition in
-                ' edit mode.
+                ' edit mode. Handled keeps the same press from reaching the form a second time
+                ' through the control that has the focus, already in edit mode.
+                e.Handled = True
                 If Pv_Mode = Head_Mode Then
                     btndecide.PerformClick()
                 Else

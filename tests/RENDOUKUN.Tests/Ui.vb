@@ -6,8 +6,8 @@ Imports System.Reflection
 ''' Drives the program's forms from a test under Mono: answers the modal message boxes and file
 ''' dialogs that the code opens, on the UI thread, in the order they appear. Message boxes are
 ''' answered with the next of Answers (OK when none is left) and their texts kept in Messages; file
-''' dialogs choose the next of Files (Nothing cancels), and the file name each offered is kept in
-''' Offered.
+''' dialogs choose the next of Files (Nothing cancels), and they are kept in FileDialogs
+''' with the file name each offered in Offered.
 ''' </summary>
 Friend Class Ui
     Implements IDisposable
@@ -17,6 +17,7 @@ Friend Class Ui
     Public Shared ReadOnly Data As String = Path.Combine(BasePath, "data")
 
     Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly FileDialogs As New List(Of FileDialog)
     Public ReadOnly Offered As New List(Of String)
     Public ReadOnly Answers As New Queue(Of DialogResult)
     Public ReadOnly Files As New Queue(Of String)
@@ -76,6 +77,7 @@ Friend Class Ui
             ElseIf TypeOf Field(f, "owner") Is FileDialog Then
                 Handled.Add(f)
                 Dim dialog As FileDialog = CType(Field(f, "owner"), FileDialog)
+                FileDialogs.Add(dialog)
                 Offered.Add(dialog.FileName)
                 Dim choice As String = If(Files.Count > 0, Files.Dequeue(), Nothing)
                 If choice Is Nothing Then
