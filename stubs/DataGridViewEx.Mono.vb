@@ -1,0 +1,61 @@
+''' <summary>
+''' Not on Windows: what Mono's DataGridView lacks when it is bound to a DataTable, as the setup
+''' screen's grid is, and the screen rests on. Mono raises no RowsAdded for bound rows, so the
+''' screen could not renumber No; removing a bound row leaves its DataRow in the table; and when
+''' the current cell enters the new row, Mono's AddNew moves the cell and cancels the row it adds.
+''' Here the rows of the bound list raise RowsAdded, Remove deletes the DataRow, and the new row
+''' gets its DataRow when an edit begins in it, the edit then going on in that row.
+''' </summary>
+Partial Public Class DataGridViewEx
+
+    Private WithEvents BoundRows As CurrencyManager
+
+    Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+        MyBase.OnDataSourceChanged(e)
+        BoundRows = If(DataSource Is Nothing OrElse BindingContext Is Nothing, Nothing, CType(BindingContext(DataSource, DataMember), CurrencyManager))
+        If Rows.Count > 1 Then OnRowsAdded(New DataGridViewRowsAddedEventArgs(0, Rows.Count - 1))
+    End Sub
+
+    Private Sub BoundRows_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles BoundRows.ListChanged
+        If e.ListChangedType = System.ComponentModel.ListChangedType.ItemAdded Then
+            OnRowsAdded(New DataGridViewRowsAddedEventArgs(e.NewIndex, 1))
+        End If
+    End Sub
+
+    Protected Overrides Sub OnUserAddedRow(ByVal e As DataGridViewRowEventArgs)
+        If Not TypeOf DataSource Is DataTable Then MyBase.OnUserAddedRow(e)
+    End Sub
+
+    Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+        Dim table As DataTable = TryCast(DataSource, DataTable)
+        If table Is Nothing OrElse e.RowIndex <> NewRowIndex Then
+            MyBase.OnCellBeginEdit(e)
+            Exit Sub
+        End If
+        e.Cancel = True
+        table.Rows.Add(table.NewRow())
+        CurrentCell = Me(e.ColumnIndex, NewRowIndex - 1)
+        BeginEdit(True)
+    End Sub
+
+    Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
+        Return New BoundRowCollection(Me)
+    End Function
+
+    Private Class BoundRowCollection
+        Inherits DataGridViewRowCollection
+
+        Public Sub New(ByVal grid As DataGridView)
+            MyBase.New(grid)
+        End Sub
+
+        Public Overrides Sub Remove(ByVal dataGridViewRow As DataGridViewRow)
+            Dim item As DataRowView = TryCast(dataGridViewRow.DataBoundItem, DataRowView)
+            If item Is Nothing Then
+                MyBase.Remove(dataGridViewRow)
+            Else
+                item.Delete()
+            End If
+        End Sub
+    End Class
+End Class
