@@ -57,6 +57,14 @@ Friend Class Ui
         GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>A key pressed while the control has the focus: the key message goes to its window.</summary>
+    Public Shared Sub Press(control As Control, key As Keys)
+        Dim m As Message = Message.Create(control.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        Dim args As Object() = {m}
+        control.GetType().GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, args)
+        Pump()
+    End Sub
+
     Private Shared Function Field(target As Object, name As String) As Object
         Dim t As Type = target.GetType()
         Do Until t Is Nothing
