@@ -4,7 +4,8 @@
 ''' screen could not renumber No; removing a bound row leaves its DataRow in the table; and when
 ''' the current cell enters the new row, Mono's AddNew moves the cell and cancels the row it adds.
 ''' Here the rows of the bound list raise RowsAdded, Remove deletes the DataRow, and the new row
-''' gets its DataRow when an edit begins in it, the edit then going on in that row.
+''' gets its DataRow when an edit begins in it, the edit then going on in that row. Mono also never
+''' asks for a cell's context menu (CellContextMenuStripNeeded): a right click asks here.
 ''' </summary>
 Partial Public Class DataGridViewEx
 
@@ -36,6 +37,15 @@ Partial Public Class DataGridViewEx
         table.Rows.Add(table.NewRow())
         CurrentCell = Me(e.ColumnIndex, NewRowIndex - 1)
         BeginEdit(True)
+    End Sub
+
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+        Dim args As New DataGridViewCellContextMenuStripNeededEventArgs(hit.ColumnIndex, hit.RowIndex)
+        OnCellContextMenuStripNeeded(args)
+        If args.ContextMenuStrip IsNot Nothing Then args.ContextMenuStrip.Show(Me, e.Location)
     End Sub
 
     Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
