@@ -47,4 +47,18 @@ Public Class MainTests
             Assert.Contains("DEBUG RENDOUKUN.Frm_Main - Frm_Main_Shown", log)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SetupAndVersionScreensOpenFromTheMenuAndGiveTheWindowBack()
+        Ui.ResetBase()
+        Using form As Frm_Main = Ui.Show(New Frm_Main()), dialogs As New Ui()
+            dialogs.Forms.Enqueue(Sub(setup) Ui.Press(CType(setup, Frm_Setup).cmbStyleSelect, Keys.F1))
+            form.tsmSetting.PerformClick()
+            Assert.True(form.Enabled)
+            dialogs.Forms.Enqueue(Sub(version) CType(version, Frm_Version).btnOK.PerformClick())
+            form.tsmVersion.PerformClick()
+            Assert.True(form.Enabled)
+            Assert.Equal("無料版（一部制限付き）", form.lblName.Text)
+        End Using
+    End Sub
 End Class

@@ -7,7 +7,7 @@ Imports System.Reflection
 ''' dialogs that the code opens, on the UI thread, in the order they appear. Message boxes are
 ''' answered with the next of Answers (OK when none is left) and their texts kept in Messages; file
 ''' dialogs choose the next of Files (Nothing cancels), and they are kept in FileDialogs
-''' with the file name each offered in Offered.
+''' with the file name each offered in Offered. Any other modal form is handed to the next of Forms.
 ''' </summary>
 Friend Class Ui
     Implements IDisposable
@@ -21,6 +21,7 @@ Friend Class Ui
     Public ReadOnly Offered As New List(Of String)
     Public ReadOnly Answers As New Queue(Of DialogResult)
     Public ReadOnly Files As New Queue(Of String)
+    Public ReadOnly Forms As New Queue(Of Action(Of Form))
     Private ReadOnly Handled As New HashSet(Of Form)
     Private WithEvents Timer As New Timer With {.Interval = 20}
 
@@ -94,6 +95,9 @@ Friend Class Ui
                     CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = choice
                     GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog, {Nothing, EventArgs.Empty})
                 End If
+            ElseIf f.Modal AndAlso Forms.Count > 0 Then
+                Handled.Add(f)
+                Forms.Dequeue()(f)
             Else
                 Continue For
             End If
