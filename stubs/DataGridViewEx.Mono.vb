@@ -4,8 +4,10 @@
 ''' screen could not renumber No; removing a bound row leaves its DataRow in the table; and when
 ''' the current cell enters the new row, Mono's AddNew moves the cell and cancels the row it adds.
 ''' Here the rows of the bound list raise RowsAdded, Remove deletes the DataRow, and the new row
-''' gets its DataRow when an edit begins in it, the edit then going on in that row. Mono also never
-''' asks for a cell's context menu (CellContextMenuStripNeeded): a right click asks here.
+''' gets its DataRow when an edit begins in it, the edit then going on in that row. Mono also leaves
+''' the current cell where it was when a row header is clicked, and never asks for a cell's context
+''' menu (CellContextMenuStripNeeded): here the click makes that row current, and a right click
+''' asks for the menu.
 ''' </summary>
 Partial Public Class DataGridViewEx
 
@@ -37,6 +39,17 @@ Partial Public Class DataGridViewEx
         table.Rows.Add(table.NewRow())
         CurrentCell = Me(e.ColumnIndex, NewRowIndex - 1)
         BeginEdit(True)
+    End Sub
+
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+        If hit.Type <> DataGridViewHitTestType.RowHeader OrElse hit.RowIndex = CurrentCellAddress.Y Then Exit Sub
+        Dim selected As DataGridViewRow() = SelectedRows.Cast(Of DataGridViewRow)().ToArray()
+        CurrentCell = Me(Math.Max(CurrentCellAddress.X, 0), hit.RowIndex)
+        For Each row As DataGridViewRow In selected
+            row.Selected = True
+        Next
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)

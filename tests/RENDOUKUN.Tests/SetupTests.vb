@@ -124,7 +124,7 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub RowMenuInsertsAndDeletesRowsAndRenumbers()
+    Public Sub RowMenuInsertsDeletesCopiesAndPastesRows()
         Ui.WriteDef("行_com_csv.ibs", """1"",""a"",""固定値"",""1""", """2"",""b"",""固定値"",""2""", """3"",""c"",""固定値"",""3""")
         Open()
         Decide(1)
@@ -139,11 +139,18 @@ Public Class SetupTests
         Dialogs.Answers.Enqueue(DialogResult.OK)
         Form.ToolStripMenuItem4.PerformClick()
         Assert.Equal({"1,,,", "2,c,固定値,3"}, Cells())
+        grid.ClearSelection()
+        grid.Rows(1).Selected = True
+        Form.ToolStripMenuItem1.PerformClick()
+        grid.CurrentCell = grid(1, 0)
+        grid.ClearSelection()
+        grid.Rows(0).Selected = True
+        Form.ToolStripMenuItem2.PerformClick()
+        Assert.Equal({"1,c,固定値,3", "2,c,固定値,3"}, Cells())
         Type(0, 1, "d")
         Type(0, 2, "ナンバリング")
-        Type(0, 3, "7")
         Ui.Press(grid, Keys.F12)
-        Assert.Equal("""1"",""d"",""ナンバリング"",""7""" & vbCrLf & """2"",""c"",""固定値"",""3""" & vbCrLf, Def("行_com_csv.ibs"))
+        Assert.Equal("""1"",""d"",""ナンバリング"",""3""" & vbCrLf & """2"",""c"",""固定値"",""3""" & vbCrLf, Def("行_com_csv.ibs"))
     End Sub
 
     <Fact>
