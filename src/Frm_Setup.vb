@@ -1260,14 +1260,14 @@ Public Class Frm_Setup
             Dim OldRows, TgtRowIdx As Integer
             Dim rw As DataGridViewRow
             OldRows = 0
-            TgtRowIdx = 0
+            TgtRowIdx = -1
             For Each rw In dgvMeisai.SelectedRows
                 If Not rw.IsNewRow Then
                     OldRows = OldRows + 1
                     ' Blank rows are inserted at the smallest selected index. The number inserted
                     ' equals the number of selected data rows, so nothing is inserted when only
                     ' the new row is selected.
-                    If rw.Index < TgtRowIdx Or TgtRowIdx = 0 Then TgtRowIdx = rw.Index
+                    If rw.Index < TgtRowIdx Or TgtRowIdx = -1 Then TgtRowIdx = rw.Index
                 End If
             Next
             For i As Integer = 1 To OldRows

@@ -549,7 +549,7 @@ Public Class Frm_Main
                                             If rbtTab.Checked = True Then
                                                 ' In tab mode, tabs inside a cell become spaces so
                                                 ' they cannot split one field into two.
-                                                RngVal = oSheet.Range(Rng).Value.ToString.Replace(vbTab, " ")    'セル内のタブコードを空白に
+                                                RngVal = If(oSheet.Range(Rng).Value, "").ToString.Replace(vbTab, " ")    'セル内のタブコードを空白に
                                             Else
                                                 RngVal = oSheet.Range(Rng).Value
                                             End If

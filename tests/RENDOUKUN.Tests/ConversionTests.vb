@@ -19,7 +19,8 @@ Public Class ConversionTests
                     """2"",""数"",""セル位置"",""B,2""",
                     """3"",""文"",""セル位置"",""C,3""",
                     """4"",""率"",""セル位置"",""D,4""",
-                    """5"",""連番"",""ナンバリング"",""十""")
+                    """5"",""空"",""セル位置"",""E,9""",
+                    """6"",""連番"",""ナンバリング"",""十""")
         If Directory.Exists(Output) Then Directory.Delete(Output, True)
         Directory.CreateDirectory(Output)
         Form = Ui.Show(New Frm_Main())
@@ -60,7 +61,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub TabModeReadsTheXlsAndFlagsANonNumericStart()
-        Assert.Equal(Sjis("山田商店" & vbTab & "42" & vbTab & "say ""hi"" there" & vbTab & "0.25" & vbTab & "＃設定値数値エラー" & vbCrLf), Convert(2, "book2.xls"))
+        Assert.Equal(Sjis("山田商店" & vbTab & "42" & vbTab & "say ""hi"" there" & vbTab & "0.25" & vbTab & vbTab & "＃設定値数値エラー" & vbCrLf), Convert(2, "book2.xls"))
         Assert.True(Form.rbtTab.Checked)
         Assert.Equal("明細.dat", Dialogs.Offered(0))
     End Sub

@@ -76,10 +76,14 @@ Public Class SetupTests
         Form.txtFileName.Text = "新"
         Form.txtIdentifier.Text = "dat"
         Type(1, 3, "100")
+        Type(2, 1, "区分")
+        Type(2, 2, "固定値")
+        Type(2, 3, "X")
+        Assert.Equal({"1,会社,セル位置,A,1", "2,連番,ナンバリング,100", "3,区分,固定値,X"}, Cells())
         Ui.Press(Form.dgvMeisai, Keys.F12)
         Assert.Equal("フォーマットの登録が完了しました。", Form.lblErrMsg.Text)
         Assert.Equal({"新_com_dat.ibs"}, Directory.GetFiles(Ui.DefPath).Select(Function(f) Path.GetFileName(f)))
-        Assert.Equal("""1"",""会社"",""セル位置"",""A,1""" & vbCrLf & """2"",""連番"",""ナンバリング"",""100""" & vbCrLf, Def("新_com_dat.ibs"))
+        Assert.Equal("""1"",""会社"",""セル位置"",""A,1""" & vbCrLf & """2"",""連番"",""ナンバリング"",""100""" & vbCrLf & """3"",""区分"",""固定値"",""X""" & vbCrLf, Def("新_com_dat.ibs"))
     End Sub
 
     <Fact>
@@ -131,11 +135,13 @@ Public Class SetupTests
         Dim grid As DataGridView = Form.dgvMeisai
         grid.ClearSelection()
         grid.Rows(1).Selected = True
-        Form.ToolStripMenuItem3.PerformClick()
-        Assert.Equal({"1,a,固定値,1", "2,,,", "3,b,固定値,2", "4,c,固定値,3"}, Cells())
-        grid.ClearSelection()
         grid.Rows(0).Selected = True
+        Form.ToolStripMenuItem3.PerformClick()
+        Assert.Equal({"1,,,", "2,,,", "3,a,固定値,1", "4,b,固定値,2", "5,c,固定値,3"}, Cells())
+        grid.ClearSelection()
+        grid.Rows(1).Selected = True
         grid.Rows(2).Selected = True
+        grid.Rows(3).Selected = True
         Dialogs.Answers.Enqueue(DialogResult.OK)
         Form.ToolStripMenuItem4.PerformClick()
         Assert.Equal({"1,,,", "2,c,固定値,3"}, Cells())
