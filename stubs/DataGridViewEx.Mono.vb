@@ -4,10 +4,14 @@
 ''' screen could not renumber No; removing a bound row leaves its DataRow in the table; and when
 ''' the current cell enters the new row, Mono's AddNew moves the cell and cancels the row it adds.
 ''' Here the rows of the bound list raise RowsAdded, Remove deletes the DataRow, and the new row
-''' gets its DataRow when an edit begins in it, the edit then going on in that row. Mono also leaves
-''' the current cell where it was when a row header is clicked, and never asks for a cell's context
-''' menu (CellContextMenuStripNeeded): here the click makes that row current, and a right click
-''' asks for the menu.
+''' gets its DataRow when an edit begins in it, the edit then going on in that row. When the cell
+''' enters the new row of a list that has rows, Mono moves the list's position along, which stops at
+''' the last row and takes the cell back there: here the position is put on the last row first.
+''' Mono also leaves the current cell where it was when a row header is clicked, lets a right click
+''' change the selection, never asks for a cell's context menu (CellContextMenuStripNeeded), and
+''' starts an edit on a key pressed with Ctrl, whose edit then writes back the old text: here the
+''' click makes that row current, a right click leaves the selection and asks for the menu, and a
+''' key with Ctrl starts no edit.
 ''' </summary>
 Partial Public Class DataGridViewEx
 
@@ -29,7 +33,16 @@ Partial Public Class DataGridViewEx
         If Not TypeOf DataSource Is DataTable Then MyBase.OnUserAddedRow(e)
     End Sub
 
+    Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+        If rowIndex >= 0 AndAlso rowIndex = NewRowIndex AndAlso BoundRows IsNot Nothing AndAlso BoundRows.Count > 0 Then BoundRows.Position = BoundRows.Count - 1
+        Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+    End Function
+
     Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+        If (ModifierKeys And Keys.Control) = Keys.Control Then
+            e.Cancel = True
+            Exit Sub
+        End If
         Dim table As DataTable = TryCast(DataSource, DataTable)
         If table Is Nothing OrElse e.RowIndex <> NewRowIndex Then
             MyBase.OnCellBeginEdit(e)
@@ -42,6 +55,7 @@ Partial Public Class DataGridViewEx
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        If e.Button = MouseButtons.Right Then Exit Sub
         MyBase.OnMouseDown(e)
         Dim hit As HitTestInfo = HitTest(e.X, e.Y)
         If hit.Type <> DataGridViewHitTestType.RowHeader OrElse hit.RowIndex = CurrentCellAddress.Y Then Exit Sub

@@ -75,10 +75,10 @@ Public Class SetupTests
         Assert.True(Form.btnOutput.Enabled And Form.btnDelete.Enabled And Not Form.btnInput.Enabled)
         Form.txtFileName.Text = "新"
         Form.txtIdentifier.Text = "dat"
-        Type(1, 3, "100")
         Type(2, 1, "区分")
         Type(2, 2, "固定値")
         Type(2, 3, "X")
+        Type(1, 3, "100")
         Assert.Equal({"1,会社,セル位置,A,1", "2,連番,ナンバリング,100", "3,区分,固定値,X"}, Cells())
         Ui.Press(Form.dgvMeisai, Keys.F12)
         Assert.Equal("フォーマットの登録が完了しました。", Form.lblErrMsg.Text)
