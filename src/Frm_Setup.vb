@@ -289,14 +289,14 @@ Public Class Frm_Setup
                     Pv_SelectFile = Pv_DefPath &
                                     Pv_DtFmtList.Rows(Pv_SelectedIndex)("フォーマット名称").ToString &
                                     Pv_DtFmtList.Rows(Pv_SelectedIndex)("区切り文字名").ToString &
-                                    "_" &
+                                    If(Pv_DtFmtList.Rows(Pv_SelectedIndex)("区切り文字名").ToString = String.Empty, String.Empty, "_") &
                                     Pv_DtFmtList.Rows(Pv_SelectedIndex)("出力修飾子").ToString &
                                     DefMdf
                 End If
 
                 ' A missing or unreadable file throws here and ends in the catch block, which sets
                 ' Pc_Error and hides the form.
-                Dim Fl As FileIO.TextFieldParser =
+                Using Fl As FileIO.TextFieldParser =
                     New FileIO.TextFieldParser(Pv_SelectFile, System.Text.Encoding.GetEncoding(932))
                 Fl.TextFieldType = FileIO.FieldType.Delimited
                 Fl.Delimiters = New String() {","}
@@ -333,6 +333,7 @@ Public Class Frm_Setup
                     Pv_DtFmtData.Rows.Add(nDt)
                 End While
                 Fl.Close()
+                End Using
                 ' An empty file is rejected before binding. For imports this also guarantees that
                 ' row 0 exists for the CurrentCell set after binding.
                 If Pv_DtFmtData.Rows.Count = 0 Then
@@ -432,7 +433,7 @@ Public Class Frm_Setup
                 Exit Try
             End If
 
-            Dim Fl As FileIO.TextFieldParser =
+            Using Fl As FileIO.TextFieldParser =
                 New FileIO.TextFieldParser(OpenFl, System.Text.Encoding.GetEncoding(932))
             Fl.TextFieldType = FileIO.FieldType.Delimited
             Fl.Delimiters = New String() {","}
@@ -465,6 +466,7 @@ Public Class Frm_Setup
                 Pv_DtFmtData.Rows.Add(nDt)
             End While
             Fl.Close()
+            End Using
             If Pv_DtFmtData.Rows.Count = 0 Then
                 lblErrMsg.Text = "フォーマット設定ファイルが不正です。（空ファイル）"
                 Exit Try
@@ -717,8 +719,8 @@ Public Class Frm_Setup
                 Pv_DtFmtList.Select("フォーマット名称 = '" & txtFileName.Text.Replace("'", "''") & "'")
             If SrtKey.Length > 0 Then
                 If Pv_UpdMode Then
-                    '編集保存の場合は1件ヒットで正常
-                    If SrtKey.Length > 1 Then
+                    '編集保存の場合は開いたフォーマット自身の1件ヒットで正常
+                    If SrtKey.Length > 1 OrElse Not SrtKey(0) Is Pv_DtFmtList.Rows(Pv_SelectedIndex) Then
                         txtFileName.BackColor = Error_Color
                         lblErrMsg.Text = "同じフォーマット名称のデータが既に存在します。"
                         Exit Sub                 'メッセージを表示してリターン
@@ -869,6 +871,7 @@ Public Class Frm_Setup
                 OutBff = OutBff & vbCrLf
             Next
 
+            Dim OldFile As String = Nothing
             If Pv_UpdMode Then
                 If Not OpenCheck(Pv_SelectFile) = Pc_OK Then
                     MessageBox.Show("「" & Pv_SelectFile & "」" &
@@ -878,10 +881,10 @@ Public Class Frm_Setup
                                     "　ファイルを閉じてから再度処理を行ってください。")
                     Exit Sub
                 Else
-                    ' In update mode the old file is deleted before the new path is built, so a
+                    ' In update mode the old file is moved to the new path before the write, so a
                     ' renamed definition or a changed delimiter or modifier leaves no second file
-                    ' behind. The old file is already gone by the time the write below starts.
-                    File.Delete(Pv_SelectFile)
+                    ' behind, and a name that cannot be made leaves the old file as it was.
+                    OldFile = Pv_SelectFile
                 End If
             End If
             'セットファイル名を作成
@@ -898,6 +901,7 @@ Public Class Frm_Setup
             'Shift-JISで書き込む
             Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
             'ファイルが既に存在している時は、上書きされる
+            If Pv_UpdMode AndAlso Not OldFile = Pv_SelectFile Then File.Move(OldFile, Pv_SelectFile)
             File.WriteAllText(Pv_SelectFile, OutBff, enc)
 
             ' The form returns to selection mode and reloads the list, so a new or renamed

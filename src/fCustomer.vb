@@ -550,9 +550,11 @@ Public Class WelratorFunc
                 If File.Exists(filename) Then 'ファイル存在 
                     ' A file held open by another process cannot be renamed, so this move fails
                     ' when the file is in use. When it succeeds, the second move puts the file
-                    ' back under its name.
-                    File.Move(filename, filename & ".bak")
-                    File.Move(filename & ".bak", filename)
+                    ' back under its name. The temporary name is new each time, so no file left
+                    ' under it can make the move fail.
+                    Dim BakFile As String = filename & "." & Guid.NewGuid().ToString("N")
+                    File.Move(filename, BakFile)
+                    File.Move(BakFile, filename)
                 End If
             End If
             OpenCheck = 0

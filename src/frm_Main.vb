@@ -380,11 +380,12 @@ Public Class Frm_Main
             End If
             ' Rebuilds the definition file name in the order Make_cmbStyleSelect splits it: name,
             ' delimiter name, "_", modifier, then DefMdf. For example "A", "XXXX", "csv" gives
-            ' "AXXXX_csv" plus DefMdf.
+            ' "AXXXX_csv" plus DefMdf. A file listed under its whole name has no "_" part.
             Dim DefFullPath As String = Pv_DefPath _
                                         & Pv_DtFmtList.Rows(cmbStyleSelect.SelectedIndex)("フォーマット名称").ToString _
                                         & Pv_DtFmtList.Rows(cmbStyleSelect.SelectedIndex)("区切り文字名").ToString _
-                                        & "_" & Pv_DtFmtList.Rows(cmbStyleSelect.SelectedIndex)("出力修飾子").ToString _
+                                        & If(Pv_DtFmtList.Rows(cmbStyleSelect.SelectedIndex)("区切り文字名").ToString = String.Empty, String.Empty, "_") _
+                                        & Pv_DtFmtList.Rows(cmbStyleSelect.SelectedIndex)("出力修飾子").ToString _
                                         & WelratorConst.DefMdf                 '*.ibs
 
             '出力ファイル名未入力チェック
@@ -551,11 +552,13 @@ Public Class Frm_Main
                                                 ' they cannot split one field into two.
                                                 RngVal = If(oSheet.Range(Rng).Value, "").ToString.Replace(vbTab, " ")    'セル内のタブコードを空白に
                                             Else
-                                                RngVal = oSheet.Range(Rng).Value
+                                                ' In comma mode a double quote is doubled so it
+                                                ' stays inside its quoted field.
+                                                RngVal = Replace(oSheet.Range(Rng).Value, """", """""")
                                             End If
                                             ResultTxt = ResultTxt & prtText & RngVal
                                         Case WelratorConst.Def_Cons
-                                            ResultTxt = ResultTxt & prtText & Rng           '連結文字戻入
+                                            ResultTxt = ResultTxt & prtText & If(rbtCom.Checked, Rng.Replace("""", """"""), Rng)           '連結文字戻入
                                         Case WelratorConst.Def_Numb             'ループ回数
                                             Dim Num As Integer
                                             If Int32.TryParse(Rng, Num) Then

@@ -3,7 +3,7 @@ Public Class ConversionTests
     Implements IDisposable
 
     Private ReadOnly Output As String = Path.Combine(Path.GetTempPath(), "rendoukun-out")
-    Private ReadOnly Form As Frm_Main
+    Private Form As Frm_Main
     Private ReadOnly Dialogs As New Ui()
 
     Public Sub New()
@@ -64,6 +64,15 @@ Public Class ConversionTests
         Assert.Equal(Sjis("山田商店" & vbTab & "42" & vbTab & "say ""hi"" there" & vbTab & "0.25" & vbTab & vbTab & "＃設定値数値エラー" & vbCrLf), Convert(2, "book2.xls"))
         Assert.True(Form.rbtTab.Checked)
         Assert.Equal("明細.dat", Dialogs.Offered(0))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertsAFormatFileNamedWithoutDelimiterAndModifier()
+        Ui.WriteDef("plain.ibs", """1"",""会社"",""セル位置"",""A,1""")
+        Form.Dispose()
+        Form = Ui.Show(New Frm_Main())
+        Assert.Equal(Sjis("株式会社テスト" & vbCrLf), Convert(Form.cmbStyleSelect.Items.IndexOf("plain"), "book1.xlsx"))
+        Assert.Equal("plain.txt", Dialogs.Offered(0))
     End Sub
 
     <Fact>

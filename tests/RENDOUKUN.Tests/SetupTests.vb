@@ -87,6 +87,17 @@ Public Class SetupTests
     End Sub
 
     <Fact>
+    Public Sub KeepsTheOpenedFormatWhenTheRenamedFileCannotBeMade()
+        Ui.WriteDef("旧_com_csv.ibs", """1"",""会社"",""セル位置"",""A,1""")
+        Open()
+        Decide(1)
+        Form.txtFileName.Text = New String("あ"c, 100)
+        Ui.Press(Form.dgvMeisai, Keys.F12)
+        Assert.StartsWith("様式設定ファイル確認時にエラーが発生しました。", Assert.Single(Dialogs.Messages))
+        Assert.Equal("""1"",""会社"",""セル位置"",""A,1""", Def("旧_com_csv.ibs").TrimEnd())
+    End Sub
+
+    <Fact>
     Public Sub ImportsADefinitionCsvIntoANewFormat()
         Dim csv As String = Path.Combine(Ui.BasePath, "import.csv")
         File.WriteAllText(csv, """7"",""会社"",""セル位置"",""B,2""" & vbCrLf & """8"",""固定"",""固定値"",""x,y""" & vbCrLf, Text.Encoding.GetEncoding(932))
