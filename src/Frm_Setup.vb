@@ -871,7 +871,7 @@ Public Class Frm_Setup
                 OutBff = OutBff & vbCrLf
             Next
 
-            Dim OldFile As String = Nothing
+            Dim NewFile As String
             If Pv_UpdMode Then
                 If Not OpenCheck(Pv_SelectFile) = Pc_OK Then
                     MessageBox.Show("「" & Pv_SelectFile & "」" &
@@ -880,11 +880,6 @@ Public Class Frm_Setup
                                     vbCrLf & vbCrLf &
                                     "　ファイルを閉じてから再度処理を行ってください。")
                     Exit Sub
-                Else
-                    ' In update mode the old file is moved to the new path before the write, so a
-                    ' renamed definition or a changed delimiter or modifier leaves no second file
-                    ' behind, and a name that cannot be made leaves the old file as it was.
-                    OldFile = Pv_SelectFile
                 End If
             End If
             'セットファイル名を作成
@@ -892,16 +887,20 @@ Public Class Frm_Setup
                 ' The file name is the format name, then CommaFile or TabFile, then "_", then the
                 ' 3-letter modifier, then DefMdf. Make_cmbStyleSelect splits names back apart on
                 ' this layout, so both places must change together.
-                Pv_SelectFile = Pv_DefPath & txtFileName.Text & CommaFile & "_" & txtIdentifier.Text & DefMdf
+                NewFile = Pv_DefPath & txtFileName.Text & CommaFile & "_" & txtIdentifier.Text & DefMdf
             Else
-                Pv_SelectFile = Pv_DefPath & txtFileName.Text & TabFile & "_" & txtIdentifier.Text & DefMdf
+                NewFile = Pv_DefPath & txtFileName.Text & TabFile & "_" & txtIdentifier.Text & DefMdf
             End If
 
             'ファイルをオープンし、内容を挿入する
             'Shift-JISで書き込む
             Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
             'ファイルが既に存在している時は、上書きされる
-            If Pv_UpdMode AndAlso Not OldFile = Pv_SelectFile Then File.Move(OldFile, Pv_SelectFile)
+            ' In update mode the old file is moved to the new path first, so a renamed definition or a
+            ' changed delimiter or modifier leaves no second file behind, and a name that cannot be
+            ' made leaves the old file, and Pv_SelectFile, as they were.
+            If Pv_UpdMode AndAlso Not NewFile = Pv_SelectFile Then File.Move(Pv_SelectFile, NewFile)
+            Pv_SelectFile = NewFile
             File.WriteAllText(Pv_SelectFile, OutBff, enc)
 
             ' The form returns to selection mode and reloads the list, so a new or renamed

@@ -87,7 +87,7 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub KeepsTheOpenedFormatWhenTheRenamedFileCannotBeMade()
+    Public Sub KeepsTheOpenedFormatWhenTheRenamedFileCannotBeMadeThenRenamesIt()
         Ui.WriteDef("旧_com_csv.ibs", """1"",""会社"",""セル位置"",""A,1""")
         Open()
         Decide(1)
@@ -95,6 +95,9 @@ Public Class SetupTests
         Ui.Press(Form.dgvMeisai, Keys.F12)
         Assert.StartsWith("様式設定ファイル確認時にエラーが発生しました。", Assert.Single(Dialogs.Messages))
         Assert.Equal("""1"",""会社"",""セル位置"",""A,1""", Def("旧_com_csv.ibs").TrimEnd())
+        Form.txtFileName.Text = "新"
+        Ui.Press(Form.dgvMeisai, Keys.F12)
+        Assert.Equal({"新_com_csv.ibs"}, Directory.GetFiles(Ui.DefPath).Select(Function(f) Path.GetFileName(f)))
     End Sub
 
     <Fact>
