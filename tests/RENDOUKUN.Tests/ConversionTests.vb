@@ -1,4 +1,4 @@
-''' <summary>The conversion on the main window (J2, J3, and the free edition's limits of J12).</summary>
+''' <summary>The conversion on the main window: the output file, the conversion, and the free edition's limits.</summary>
 Public Class ConversionTests
     Implements IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>The main window: start (J1), exit (J11) and the log (J13).</summary>
+''' <summary>The main window: start, exit and the log.</summary>
 Public Class MainTests
 
     ''' <summary>Makes the start form as the application framework makes it.</summary>

@@ -1,4 +1,4 @@
-''' <summary>The format setup screen (J4 to J9), as the main window opens it for the free edition.</summary>
+''' <summary>The format setup screen, as the main window opens it for the free edition.</summary>
 Public Class SetupTests
     Implements IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>The version dialog (J10), as the main window opens it from its menu.</summary>
+''' <summary>The version dialog, as the main window opens it from its menu.</summary>
 Public Class VersionTests
 
     Private Shared Function Open() As Frm_Version
