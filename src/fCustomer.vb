@@ -359,7 +359,6 @@ Public Class WelratorFunc
         ' invalid month or day from that path.
         Dim chkDate As Date
         chkDate = New Date(yyyy, mm, dd)
-        Dim JPCal As New System.Globalization.JapaneseCalendar
         Return chkDate.ToString("ggyy年MM月dd日", ci)
 
     End Function
@@ -424,10 +423,10 @@ Public Class WelratorFunc
             End If
 
             ' 英文字以外の場合
-            Dim [cstr] As Char = Mid(column, 1, 1)
+            Dim ch As Char = Mid(column, 1, 1)
             ' Only the first three positions can exist after the length check above, so these
             ' three tests cover every character.
-            If ("A"c <= [cstr] AndAlso [cstr] <= "Z"c AndAlso 1 = 1) OrElse ("a"c <= [cstr] AndAlso [cstr] <= "z"c AndAlso 1 = 1) Then
+            If ("A"c <= ch AndAlso ch <= "Z"c) OrElse ("a"c <= ch AndAlso ch <= "z"c) Then
                 ' 英文字の場合
             Else
                 ' 英文字以外の場合は要求されていないデータなので０を返す
@@ -437,8 +436,8 @@ Public Class WelratorFunc
 
             ' ２文字目の判定
             If len > 1 Then
-                [cstr] = Mid(column, 2, 1)
-                If ("A"c <= [cstr] AndAlso [cstr] <= "Z"c AndAlso 1 = 1) OrElse ("a"c <= [cstr] AndAlso [cstr] <= "z"c AndAlso 1 = 1) Then
+                ch = Mid(column, 2, 1)
+                If ("A"c <= ch AndAlso ch <= "Z"c) OrElse ("a"c <= ch AndAlso ch <= "z"c) Then
                     ' ２文字目がアルファベットの場合は正しい
                 Else
                     ' ２文字目がアルファベット以外を除外する
@@ -449,8 +448,8 @@ Public Class WelratorFunc
 
             ' ３文字目の判定
             If len > 2 Then
-                [cstr] = Mid(column, 3, 1)
-                If ("A"c <= [cstr] AndAlso [cstr] <= "Z"c AndAlso 1 = 1) OrElse ("a"c <= [cstr] AndAlso [cstr] <= "z"c AndAlso 1 = 1) Then
+                ch = Mid(column, 3, 1)
+                If ("A"c <= ch AndAlso ch <= "Z"c) OrElse ("a"c <= ch AndAlso ch <= "z"c) Then
                     ' ３文字目がアルファベットの場合は正しい
                 Else
                     ' ３文字目がアルファベット以外を除外する
@@ -460,7 +459,7 @@ Public Class WelratorFunc
             End If
 
             ' Zero-padding column
-            column = column.PadLeft(3, CChar("0"))
+            column = column.PadLeft(3, "0"c)
             Dim sum As Integer = 0
             Dim cs(2) As String
             cs(2) = Mid(column, 1, 1)
