@@ -56,11 +56,11 @@ Partial Class Frm_Setup
         Me.Label2 = New System.Windows.Forms.Label()
         Me.lblErrMsg = New System.Windows.Forms.Label()
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.ToolStripMenuItem0 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmCut = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmCopy = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmPaste = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmInsertRows = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmDeleteRows = New System.Windows.Forms.ToolStripMenuItem()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.番号 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.項目名 = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -367,42 +367,42 @@ Partial Class Frm_Setup
         '
         'ContextMenuStrip1
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem0, Me.ToolStripMenuItem1, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmCut, Me.tsmCopy, Me.tsmPaste, Me.tsmInsertRows, Me.tsmDeleteRows})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip2"
         Me.ContextMenuStrip1.Size = New System.Drawing.Size(137, 114)
         '
-        'ToolStripMenuItem0
+        'tsmCut
         '
-        Me.ToolStripMenuItem0.Enabled = False
-        Me.ToolStripMenuItem0.Name = "ToolStripMenuItem0"
-        Me.ToolStripMenuItem0.Size = New System.Drawing.Size(136, 22)
-        Me.ToolStripMenuItem0.Text = "切り取り"
-        Me.ToolStripMenuItem0.Visible = False
+        Me.tsmCut.Enabled = False
+        Me.tsmCut.Name = "tsmCut"
+        Me.tsmCut.Size = New System.Drawing.Size(136, 22)
+        Me.tsmCut.Text = "切り取り"
+        Me.tsmCut.Visible = False
         '
-        'ToolStripMenuItem1
+        'tsmCopy
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.ShortcutKeyDisplayString = ""
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(136, 22)
-        Me.ToolStripMenuItem1.Text = "コピー"
+        Me.tsmCopy.Name = "tsmCopy"
+        Me.tsmCopy.ShortcutKeyDisplayString = ""
+        Me.tsmCopy.Size = New System.Drawing.Size(136, 22)
+        Me.tsmCopy.Text = "コピー"
         '
-        'ToolStripMenuItem2
+        'tsmPaste
         '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Size = New System.Drawing.Size(136, 22)
-        Me.ToolStripMenuItem2.Text = "貼り付け"
+        Me.tsmPaste.Name = "tsmPaste"
+        Me.tsmPaste.Size = New System.Drawing.Size(136, 22)
+        Me.tsmPaste.Text = "貼り付け"
         '
-        'ToolStripMenuItem3
+        'tsmInsertRows
         '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Size = New System.Drawing.Size(136, 22)
-        Me.ToolStripMenuItem3.Text = "空白行挿入"
+        Me.tsmInsertRows.Name = "tsmInsertRows"
+        Me.tsmInsertRows.Size = New System.Drawing.Size(136, 22)
+        Me.tsmInsertRows.Text = "空白行挿入"
         '
-        'ToolStripMenuItem4
+        'tsmDeleteRows
         '
-        Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
-        Me.ToolStripMenuItem4.Size = New System.Drawing.Size(136, 22)
-        Me.ToolStripMenuItem4.Text = "行削除"
+        Me.tsmDeleteRows.Name = "tsmDeleteRows"
+        Me.tsmDeleteRows.Size = New System.Drawing.Size(136, 22)
+        Me.tsmDeleteRows.Text = "行削除"
         '
         'GroupBox1
         '
@@ -522,11 +522,11 @@ Partial Class Frm_Setup
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents lblErrMsg As System.Windows.Forms.Label
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents ToolStripMenuItem0 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmInsertRows As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmDeleteRows As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmPaste As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnDelete As System.Windows.Forms.Button
     Friend WithEvents dgvMeisai As RENDOUKUN.DataGridViewEx
     Friend WithEvents cmbStyleSelect As System.Windows.Forms.ComboBox

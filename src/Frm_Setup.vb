@@ -216,7 +216,7 @@ Public Class Frm_Setup
         log.Debug("End AtenaKun")
     End Sub
 
-    Private Sub Mainform_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Frm_Setup_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.F1
                 ' KeyPreview is on, so function keys reach the form even while the grid has focus.
@@ -1123,23 +1123,23 @@ Public Class Frm_Setup
             Else
                 '行操作（コンテクストメニューと同じ）
                 If e.KeyCode = Keys.C AndAlso e.Control Then
-                    ToolStripMenuItem1.PerformClick()
+                    tsmCopy.PerformClick()
                     e.Handled = True
                 End If
                 If e.KeyCode = Keys.X AndAlso e.Control Then
-                    ToolStripMenuItem0.PerformClick()
+                    tsmCut.PerformClick()
                     e.Handled = True
                 End If
                 If e.KeyCode = Keys.V AndAlso e.Control Then
-                    ToolStripMenuItem2.PerformClick()
+                    tsmPaste.PerformClick()
                     e.Handled = True
                 End If
                 If e.KeyCode = Keys.Add AndAlso e.Control Then
-                    ToolStripMenuItem3.PerformClick()
+                    tsmInsertRows.PerformClick()
                     e.Handled = True
                 End If
                 If e.KeyCode = Keys.D AndAlso e.Control Then
-                    ToolStripMenuItem4.PerformClick()
+                    tsmDeleteRows.PerformClick()
                     e.Handled = True
                 End If
             End If
@@ -1158,14 +1158,14 @@ Public Class Frm_Setup
     ''' コピー
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub DataGridViewRow_Copy(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem0.Click, ToolStripMenuItem1.Click
+    Private Sub DataGridViewRow_Copy(sender As System.Object, e As System.EventArgs) Handles tsmCut.Click, tsmCopy.Click
         Try
             'クリップに貼り付ける
             Clipboard.SetDataObject(dgvMeisai.GetClipboardContent)
             ' The second SetDataObject keeps only the plain-text form, the same as the Ctrl+C
             ' handling in DataGridView_KeyDown.
             Clipboard.SetDataObject(Clipboard.GetData(DataFormats.Text))
-            If sender.name = "ToolStripMenuItem0" Then
+            If sender.name = "tsmCut" Then
                 Pv_CopyMode = False
             Else
                 Pv_CopyMode = True
@@ -1185,7 +1185,7 @@ Public Class Frm_Setup
     ''' 貼り付け
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub DataGridViewRow_Paste(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub DataGridViewRow_Paste(sender As System.Object, e As System.EventArgs) Handles tsmPaste.Click
         Try
             If dgvMeisai.CurrentCell Is Nothing Then Return
             '選択されているセルの取得
@@ -1257,7 +1257,7 @@ Public Class Frm_Setup
     ''' データ行挿入
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub DataGridViewRow_Insert(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem3.Click
+    Private Sub DataGridViewRow_Insert(sender As System.Object, e As System.EventArgs) Handles tsmInsertRows.Click
         Try
             '選択行の検出
             Dim OldRows, TgtRowIdx As Integer
@@ -1291,7 +1291,7 @@ Public Class Frm_Setup
     ''' データ行削除
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub DataGridViewRow_Delete(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem4.Click
+    Private Sub DataGridViewRow_Delete(sender As System.Object, e As System.EventArgs) Handles tsmDeleteRows.Click
         Try
             '確認メッセージボックスの表示
             Dim MsgTxt As String =
@@ -1555,16 +1555,16 @@ Public Class Frm_Setup
             ' delimiter part is neither CommaFile nor TabFile is listed under its whole name, with
             ' empty delimiter and modifier.
             For Each Fl As IO.FileInfo In Files
-                Dim NDms As String = Path.GetFileNameWithoutExtension(Fl.FullName)
-                Dim DlmName As String = WelratorFunc.Left(WelratorFunc.Right(NDms, 8), 4)
-                Dim OutMdfName As String = WelratorFunc.Right(NDms, 3)
+                Dim FileLeft As String = Path.GetFileNameWithoutExtension(Fl.FullName)
+                Dim DlmName As String = WelratorFunc.Left(WelratorFunc.Right(FileLeft, 8), 4)
+                Dim OutMdfName As String = WelratorFunc.Right(FileLeft, 3)
                 nwRw = Ds.DtFmtList.NewRow
                 If DlmName = CommaFile Or DlmName = TabFile Then
-                    nwRw.Item("フォーマット名称") = WelratorFunc.Left(NDms, NDms.Length - 8)
+                    nwRw.Item("フォーマット名称") = WelratorFunc.Left(FileLeft, FileLeft.Length - 8)
                     nwRw.Item("区切り文字名") = DlmName
                     nwRw.Item("出力修飾子") = OutMdfName
                 Else
-                    nwRw.Item("フォーマット名称") = NDms
+                    nwRw.Item("フォーマット名称") = FileLeft
                     nwRw.Item("区切り文字名") = String.Empty
                     nwRw.Item("出力修飾子") = String.Empty
                 End If

@@ -150,22 +150,22 @@ Public Class SetupTests
         grid.ClearSelection()
         grid.Rows(1).Selected = True
         grid.Rows(0).Selected = True
-        Form.ToolStripMenuItem3.PerformClick()
+        Form.tsmInsertRows.PerformClick()
         Assert.Equal({"1,,,", "2,,,", "3,a,固定値,1", "4,b,固定値,2", "5,c,固定値,3"}, Cells())
         grid.ClearSelection()
         grid.Rows(1).Selected = True
         grid.Rows(2).Selected = True
         grid.Rows(3).Selected = True
         Dialogs.Answers.Enqueue(DialogResult.OK)
-        Form.ToolStripMenuItem4.PerformClick()
+        Form.tsmDeleteRows.PerformClick()
         Assert.Equal({"1,,,", "2,c,固定値,3"}, Cells())
         grid.ClearSelection()
         grid.Rows(1).Selected = True
-        Form.ToolStripMenuItem1.PerformClick()
+        Form.tsmCopy.PerformClick()
         grid.CurrentCell = grid(1, 0)
         grid.ClearSelection()
         grid.Rows(0).Selected = True
-        Form.ToolStripMenuItem2.PerformClick()
+        Form.tsmPaste.PerformClick()
         Assert.Equal({"1,c,固定値,3", "2,c,固定値,3"}, Cells())
         Type(0, 1, "d")
         Type(0, 2, "ナンバリング")
