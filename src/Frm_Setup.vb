@@ -988,7 +988,6 @@ Public Class Frm_Setup
     ''' <remarks></remarks>
     Private Sub DataGridView_CellContextMenuStripNeeded(ByVal sender As Object, ByVal e As DataGridViewCellContextMenuStripNeededEventArgs) Handles dgvMeisai.CellContextMenuStripNeeded
         Try
-            Dim dgv As DataGridView = CType(sender, System.Windows.Forms.DataGridView)
             '行ヘッダー以外の場合は何もしない
             If 0 <= e.ColumnIndex Then Exit Sub
 
@@ -1064,14 +1063,12 @@ Public Class Frm_Setup
                     Dim rows() As String = inputTxt.TrimEnd(vbLf.ToCharArray()).Split(vbLf.ToCharArray())
                     '列の最大文字数を取得
                     Dim outColWdh As Integer = 3                              '項目名以降の最小カラム数
-                    Dim maxSpc As Integer = 0
                     Dim spCnt As Integer
                     Dim cl As DataGridViewCell
                     For Each cl In dgvMeisai.SelectedCells
                         '現在のカラムまでのタブ数を調べる
                         spCnt = cl.ColumnIndex
                         If outColWdh > spCnt Then outColWdh = spCnt
-                        If maxSpc < spCnt Then maxSpc = spCnt
                     Next
                     '列（データの貼り付け）
                     Dim rowData, clmData() As String

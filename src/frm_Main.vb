@@ -227,8 +227,7 @@ Public Class Frm_Main
             ' An existing output file reopens in its own folder. Otherwise the dialog starts on
             ' the desktop with format name plus extension, e.g. "A.dat".
             If File.Exists(sfd.FileName) Then           '既存出力ファイル参照なら初期FLD
-                Dim Pv_LastFld As String = Path.GetDirectoryName(txtFileName.Text)
-                sfd.InitialDirectory = Pv_LastFld
+                sfd.InitialDirectory = Path.GetDirectoryName(txtFileName.Text)
             Else
                 sfd.InitialDirectory = _
                  Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
@@ -454,8 +453,7 @@ Public Class Frm_Main
             '入力ファイルの選択
             Dim fdl As New OpenFileDialog
             If File.Exists(Pv_LastPath) Then                '最終選択ファイルが存在するなら
-                Dim Pv_LastFld As String = Path.GetDirectoryName(Pv_LastPath)
-                fdl.InitialDirectory = Pv_LastFld
+                fdl.InitialDirectory = Path.GetDirectoryName(Pv_LastPath)
             Else
                 fdl.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
             End If
@@ -486,7 +484,7 @@ Public Class Frm_Main
                 For Each fil As String In fdl.FileNames
                     ' Pv_LastPath is set only while it is empty. The dialog therefore keeps
                     ' opening in the folder of the first file picked this session.
-                    If Pv_LastPath.ToString.Equals(String.Empty) Then
+                    If Pv_LastPath.Equals(String.Empty) Then
                         Pv_LastPath = fil
                     End If
 
@@ -521,7 +519,6 @@ Public Class Frm_Main
                 Dim oBook
                 Dim oSheet
                 Dim oSheetName
-                Dim iSheetCount As Integer
                 Dim prtText As String                       '引数を編集するテキスト変数
                 Dim RngVal As String                        '取込対象セル
                 Try
@@ -532,7 +529,6 @@ Public Class Frm_Main
                         ' Sheets(1) and then fetched from Worksheets.
                         oSheetName = oBook.Sheets.Item(1).Name
                         Try
-                            iSheetCount = oBook.Worksheets.Count
                             oSheet = oBook.Worksheets(oSheetName)
                             If rbtCom.Checked = True Then
                                 prtText = """"
@@ -546,7 +542,7 @@ Public Class Frm_Main
                                         Case WelratorConst.Def_Cell
                                             ' Commas are stripped from the cell address before it
                                             ' is passed to Range.
-                                            Rng = Rng.ToString.Replace(",", "")
+                                            Rng = Rng.Replace(",", "")
                                             If rbtTab.Checked = True Then
                                                 ' In tab mode, tabs inside a cell become spaces so
                                                 ' they cannot split one field into two.

@@ -62,12 +62,6 @@ Namespace Excel
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
-
         Friend Sub Add(ByVal sheet As Worksheet)
             List.Add(sheet)
         End Sub
